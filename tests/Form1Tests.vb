@@ -84,8 +84,9 @@ Public Class Form1Tests
     <Fact>
     Sub DownloadAndInstallEndsCallerAndStartsInstaller()
         Dim download As String = IO.Path.Combine(Application.StartupPath, "update_tmp.exe")
+        Dim trace As String = IO.Path.ChangeExtension(download, "log")
         IO.File.Delete(download)
-        IO.File.Delete(IO.Path.ChangeExtension(download, "log"))
+        IO.File.Delete(trace)
         Using caller As Process = Process.Start("sleep", "60")
             Dim form As Form1 = Start("updateFileUrl", Url & "Installer.exe", "processID", caller.Id.ToString)
             Pump(Function() form.ButtonUpdate.Enabled)
@@ -95,8 +96,8 @@ Public Class Form1Tests
             Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(Served, "Installer.exe")), IO.File.ReadAllBytes(download))
             Assert.True(caller.HasExited)
         End Using
-        Pump(Function() IO.File.Exists(IO.Path.ChangeExtension(download, "log")))
-        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(download, "log")))
+        Pump(Function() IO.File.Exists(trace))
+        Assert.True(IO.File.Exists(trace))
     End Sub
 
     <Theory>
