@@ -39,9 +39,9 @@ Public Class Form1
         If (IO.File.Exists(Application.StartupPath + "\" + fileVersion)) Then
             ' Read current version number from file
             currentVersion = IO.File.ReadAllText(Application.StartupPath + "\" + fileVersion)
-        Else
+        ElseIf fileVersion <> "" Then
             ' File doesn't exist create empty file
-            IO.File.Create(Application.StartupPath + "\" + fileVersion)
+            IO.File.Create(Application.StartupPath + "\" + fileVersion).Close()
         End If
 
         ' Download new version number and check if an update is available
@@ -119,8 +119,14 @@ Public Class Form1
 
     End Sub
 
-    Private Sub DownloadFileCompleted() Handles WC.DownloadFileCompleted
+    Private Sub DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles WC.DownloadFileCompleted
 
+        If e.Error IsNot Nothing Then
+            ' Error
+            Label1.Text = "Connection Error"
+            TextBox1.Text = "There was a error downloading the update." + vbCrLf + "Check you internet connection or firewall."
+            Return
+        End If
         Label1.Text = "Restarting the Software"
         Application.DoEvents()
         RestartSoftware()

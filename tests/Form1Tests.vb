@@ -79,6 +79,12 @@ Public Class Form1Tests
         Pump(Function() form.ButtonUpdate.Enabled)
         Assert.Equal("There are new updates available.", form.Label1.Text)
         form.Close()
+
+        ' Without a version file name it checks the built-in version
+        form = Start("fileVersion", "")
+        Pump(Function() form.ButtonUpdate.Enabled)
+        Assert.Equal("There are new updates available.", form.Label1.Text)
+        form.Close()
     End Sub
 
     <Fact>
@@ -88,7 +94,16 @@ Public Class Form1Tests
         IO.File.Delete(download)
         IO.File.Delete(trace)
         Using caller As Process = Process.Start("sleep", "60")
-            Dim form As Form1 = Start("updateFileUrl", Url & "Installer.exe", "processID", caller.Id.ToString)
+            ' A failed download leaves the caller running
+            Dim form As Form1 = Start("updateFileUrl", Url & "missing.exe", "processID", caller.Id.ToString)
+            Pump(Function() form.ButtonUpdate.Enabled)
+            form.ButtonUpdate.PerformClick()
+            Pump(Function() form.Label1.Text = "Connection Error")
+            Assert.Equal("Connection Error", form.Label1.Text)
+            Assert.False(caller.HasExited)
+            form.Close()
+
+            form = Start("updateFileUrl", Url & "Installer.exe", "processID", caller.Id.ToString)
             Pump(Function() form.ButtonUpdate.Enabled)
             form.ButtonUpdate.PerformClick()
             Pump(Function() form.IsDisposed)
