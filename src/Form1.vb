@@ -91,8 +91,7 @@ Public Class Form1
 
     Public Sub DownloadUpdatetext()
 
-        Dim updatetext As String = WC.DownloadString(updateTextUrl)
-        TextBox1.Text = updatetext
+        TextBox1.Text = WC.DownloadString(updateTextUrl)
         TextBox1.SelectionLength = 0
 
     End Sub
